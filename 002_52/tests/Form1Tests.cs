@@ -20,8 +20,7 @@ namespace レッスン5_2
 
         public void Dispose()
         {
-            MyProject.Forms.Form2.Dispose();
-            MyProject.Forms.Form1.Dispose();
+            form.Dispose();
         }
 
         // Runs act; the first modal window that opens meanwhile is handed to onDialog, which
