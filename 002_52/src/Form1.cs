@@ -615,16 +615,26 @@ namespace レッスン5_2
         /// Each tick loads ANIME&lt;n&gt;.BMP from the current working directory, with n running 1
         /// to 20 and then back to 1. The file name is built before the wrap, so frame 20 is still
         /// shown; ImgNo is then reset to 0 and the increment after loading makes it 1. A missing
-        /// file throws from Image.FromFile, so the tick stops before ImgNo advances.
+        /// file stops the animation as Stop does and says so once; the next start goes on with the
+        /// frame after it.
         /// </summary>
         private void Timer1_Tick(object sender, EventArgs e)
         {
             string n_string = "ANIME" + Conversions.ToString(ImgNo) + ".BMP";
             if (ImgNo == 20)
                 ImgNo = 0;
-            // Every tick replaces the image with a newly loaded Bitmap, and the previous Image
-            // object is not disposed here.
-            PictureBox1.Image = Image.FromFile(n_string);
+            // Every tick replaces the image with a newly loaded Bitmap and disposes the previous one.
+            Image previous = PictureBox1.Image;
+            try
+            {
+                PictureBox1.Image = Image.FromFile(n_string);
+                previous?.Dispose();
+            }
+            catch (System.IO.FileNotFoundException)
+            {
+                ToolStripButton1_Click(sender, e);
+                MessageBox.Show(n_string + " が見つかりません", "Caution", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+            }
             // ImgNo stays between 1 and 20 because of the wrap above, so the checked addition
             // cannot overflow in practice.
             ImgNo = checked(ImgNo + 1);

@@ -53,7 +53,12 @@ namespace レッスン5_2
                     frame.Save(Path.Combine(folder, "ANIME" + n + ".BMP"), ImageFormat.Bmp);
             Environment.CurrentDirectory = folder;
             var shown = new List<int>();
-            form.Timer1.Tick += (s, e) => shown.Add(form.PictureBox1.Image.Width);
+            var images = new List<Image>();
+            form.Timer1.Tick += (s, e) =>
+            {
+                shown.Add(form.PictureBox1.Image.Width);
+                images.Add(form.PictureBox1.Image);
+            };
             form.TextBox1.Text = "1";
 
             Assert.False(form.ToolStripButton1.Enabled);
@@ -63,6 +68,8 @@ namespace レッスン5_2
             for (DateTime end = DateTime.Now.AddSeconds(20); shown.Count < 21 && DateTime.Now < end;)
                 Application.DoEvents();
             Assert.Equal(new[] { 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 1 }, shown.GetRange(0, 21));
+            // A frame is released once the next one replaces it.
+            Assert.Throws<ArgumentException>(() => images[0].Width);
 
             form.ToolStripButton1.PerformClick();
             Assert.True(form.ToolStripButton2.Enabled);
@@ -71,6 +78,29 @@ namespace レッスン5_2
             for (DateTime end = DateTime.Now.AddMilliseconds(200); DateTime.Now < end;)
                 Application.DoEvents();
             Assert.Equal(count, shown.Count);
+        }
+
+        [Fact]
+        public void MissingFrameStopsTheAnimationWithOneCaution()
+        {
+            string folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
+            Directory.CreateDirectory(folder);
+            Environment.CurrentDirectory = folder;
+            form.TextBox1.Text = "1";
+            string caption = null;
+            WhileModal(dialog => { caption = dialog.Text; dialog.Close(); }, () =>
+            {
+                form.ToolStripButton2.PerformClick();
+                for (DateTime end = DateTime.Now.AddSeconds(5); caption == null && DateTime.Now < end;)
+                    Application.DoEvents();
+            });
+            for (DateTime end = DateTime.Now.AddMilliseconds(200); DateTime.Now < end;)
+                Application.DoEvents();
+            Assert.Equal("Caution", caption);
+            Assert.Single(Application.OpenForms);
+            Assert.False(form.Timer1.Enabled);
+            Assert.True(form.ToolStripButton2.Enabled);
+            Assert.False(form.ToolStripButton1.Enabled);
         }
 
         [Fact]
