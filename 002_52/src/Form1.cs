@@ -1,5 +1,4 @@
 using System;
-using System.Collections;
 using System.ComponentModel;
 using System.Diagnostics;
 using System.Drawing;
@@ -319,15 +318,11 @@ namespace レッスン5_2
             }
         }
 
-        private static ArrayList __ENCList = new ArrayList();
-
         public Form1()
         {
             // Form1_Load is attached before InitializeComponent runs. The handler only fires when
             // the form loads, and by then every control it touches already exists.
             Load += Form1_Load;
-            lock (__ENCList)
-                __ENCList.Add(new WeakReference(this));
             // The first tick shows ANIME1.BMP.
             ImgNo = 1;
             // InitializeComponent assigns through the properties, and each setter hooks up its
