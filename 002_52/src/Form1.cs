@@ -615,7 +615,7 @@ namespace レッスン5_2
         /// </summary>
         private void Timer1_Tick(object sender, EventArgs e)
         {
-            string n_string = "ANIME" + Conversions.ToString(ImgNo) + ".BMP";
+            string n_string = "ANIME" + ImgNo + ".BMP";
             if (ImgNo == 20)
                 ImgNo = 0;
             // Every tick replaces the image with a newly loaded Bitmap and disposes the previous one.
@@ -630,9 +630,7 @@ namespace レッスン5_2
                 ToolStripButton1_Click(sender, e);
                 MessageBox.Show(n_string + " が見つかりません", "Caution", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
-            // ImgNo stays between 1 and 20 because of the wrap above, so the checked addition
-            // cannot overflow in practice.
-            ImgNo = checked(ImgNo + 1);
+            ImgNo += 1;
         }
 
         private int ImgNo;
@@ -677,12 +675,12 @@ namespace レッスン5_2
 
         private void HScrollBar1_Scroll(object sender, ScrollEventArgs e)
         {
-            TextBox1.Text = Conversions.ToString(HScrollBar1.Value);
+            TextBox1.Text = HScrollBar1.Value.ToString();
         }
 
         private void HScrollBar1_ValueChanged(object sender, EventArgs e)
         {
-            TextBox1.Text = Conversions.ToString(HScrollBar1.Value);
+            TextBox1.Text = HScrollBar1.Value.ToString();
         }
     }
 }
