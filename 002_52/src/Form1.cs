@@ -652,10 +652,10 @@ namespace レッスン5_2
         private void TextBox1_TextChanged(object sender, EventArgs e)
         {
             // 入力チェック
-            if (TextBox1.Text == "" | TextBox1.Text == "0" | !Information.IsNumeric(TextBox1.Text))
+            if (TextBox1.Text == "" || TextBox1.Text == "0" || !Information.IsNumeric(TextBox1.Text))
             {
                 MessageBox.Show("数値を入力してください", "Caution", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-                HScrollBar1.Value = 1;
+                HScrollBar1.Value = HScrollBar1.Minimum;
             }
             else
             {
