@@ -9,7 +9,6 @@ using Microsoft.VisualBasic.CompilerServices;
 
 namespace レッスン5_2
 {
-    [DesignerGenerated()]
     public class Form1 : System.Windows.Forms.Form
     {
 

@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace レッスン5_2
 {
@@ -10,7 +9,6 @@ namespace レッスン5_2
     /// The speed dialog that 速度(S) &gt; 設定... shows modally. OK hands its text to Form1's text
     /// box, whose own check sets the bar and the timer; キャンセル closes it and changes nothing.
     /// </summary>
-    [DesignerGenerated()]
     public class Form2 : System.Windows.Forms.Form
     {
 
