@@ -24,7 +24,7 @@ namespace レッスン5_2.My
             {
                 get
                 {
-                    return m_Form1 = Create__Instance__(m_Form1);
+                    return m_Form1 = CreateInstance(m_Form1);
                 }
             }
 
@@ -32,11 +32,11 @@ namespace レッスン5_2.My
             {
                 get
                 {
-                    return m_Form2 = Create__Instance__(m_Form2);
+                    return m_Form2 = CreateInstance(m_Form2);
                 }
             }
 
-            private static T Create__Instance__<T>(T instance) where T : Form, new()
+            private static T CreateInstance<T>(T instance) where T : Form, new()
             {
                 return instance == null || instance.IsDisposed ? new T() : instance;
             }
