@@ -19,7 +19,6 @@ namespace レッスン5_2
             {
                 return _MenuStrip1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -34,7 +33,6 @@ namespace レッスン5_2
             {
                 return _ファイルFToolStripMenuItem;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -49,7 +47,6 @@ namespace レッスン5_2
             {
                 return _終了XToolStripMenuItem;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -76,7 +73,6 @@ namespace レッスン5_2
             {
                 return _速度SToolStripMenuItem;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -91,7 +87,6 @@ namespace レッスン5_2
             {
                 return _設定ToolStripMenuItem;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -115,7 +110,6 @@ namespace レッスン5_2
             {
                 return _ToolStrip1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -130,7 +124,6 @@ namespace レッスン5_2
             {
                 return _ToolStripButton1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -154,7 +147,6 @@ namespace レッスン5_2
             {
                 return _ToolStripButton2;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -178,7 +170,6 @@ namespace レッスン5_2
             {
                 return _ToolStripButton3;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -202,7 +193,6 @@ namespace レッスン5_2
             {
                 return _PictureBox1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -217,7 +207,6 @@ namespace レッスン5_2
             {
                 return _Timer1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -241,7 +230,6 @@ namespace レッスン5_2
             {
                 return _Label1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -256,7 +244,6 @@ namespace レッスン5_2
             {
                 return _TextBox1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -280,7 +267,6 @@ namespace レッスン5_2
             {
                 return _ToolTip1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -295,7 +281,6 @@ namespace レッスン5_2
             {
                 return _HScrollBar1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {

@@ -19,7 +19,6 @@ namespace レッスン5_2
             {
                 return _Label1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -34,7 +33,6 @@ namespace レッスン5_2
             {
                 return _TextBox1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -49,7 +47,6 @@ namespace レッスン5_2
             {
                 return _Button1;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
@@ -73,7 +70,6 @@ namespace レッスン5_2
             {
                 return _Button2;
             }
-            [MethodImpl(MethodImplOptions.Synchronized)]
             [DebuggerNonUserCode()]
             set
             {
